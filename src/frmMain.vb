@@ -7,10 +7,10 @@ Public Class frmMain
 
         ''' <summary>
         ''' This is the text the CheckedListBox shows. It drops the first three characters of the
-        ''' path and turns underscores into dots, so "abc6_1_4" shows as "Version: 6.1.4".
+        ''' folder's name and turns underscores into dots, so "abc6_1_4" shows as "Version: 6.1.4".
         ''' </summary>
         Public Overrides Function ToString() As String
-            ToString = "Version: " & directory.ToString.Substring(3, directory.ToString.Length - 3)
+            ToString = "Version: " & directory.Name.Substring(3, directory.Name.Length - 3)
             ToString = ToString.Replace("_", ".")
         End Function
     End Class

@@ -44,7 +44,13 @@ Public Class frmMain
 
         Dim dirInfo As New System.IO.DirectoryInfo(dirName)
         Dim dirVersion As Version
-        Dim dirList As Object = dirInfo.GetDirectories()
+        Dim dirList As Object
+        Try
+            dirList = dirInfo.GetDirectories()
+        Catch ex As System.IO.DirectoryNotFoundException
+            MsgBox("Error: " & dirName & " could not be found. Please make sure AIM 6 is installed.")
+            Exit Sub
+        End Try
         Dim dir As Object
 
         ' Every subdirectory of dirName is listed as a version, with no filtering.
@@ -106,6 +112,7 @@ Public Class frmMain
                     ' already edited file.
                     System.IO.File.Replace(WriteLocation, DeadAdFile, DeadAdFile & ".bak")
                 Catch
+                    System.IO.File.Delete(WriteLocation)
                     MsgBox("Could not update " & DeadAdFile & ". Please make sure aim is fully exited and try again.")
                     IsNotDead = IsNotDead + 1
                 End Try
@@ -144,6 +151,7 @@ Public Class frmMain
                 Try
                     System.IO.File.Replace(WriteLocation, DeadStringsString, DeadStringsString & ".bak")
                 Catch
+                    System.IO.File.Delete(WriteLocation)
                     MsgBox("Could not update " & DeadStringsString & ". Please make sure aim is fully exited and try again.")
                     IsNotDead = IsNotDead + 1
                 End Try
@@ -178,9 +186,9 @@ Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' On mouse release, CheckedItems already includes the click that just happened.
+    ''' On mouse or key release, CheckedItems already includes the click or key press that just happened.
     ''' </summary>
-    Private Sub Installations_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Installations.MouseUp
+    Private Sub Installations_MouseUp(ByVal sender As Object, ByVal e As System.EventArgs) Handles Installations.MouseUp, Installations.KeyUp
         'Remove the de-ad button iff there are no checked items
         If Installations.CheckedItems.Count > 0 Then
             RemoveAdsButton.Enabled = True
@@ -200,6 +208,7 @@ Public Class frmMain
             NotEnded = MsgBox("AIM is currently running, and must be closed before the ad removal process can continue. Would you like me to close AIM?", MsgBoxStyle.YesNo, "AIM Running")
             If NotEnded = MsgBoxResult.Yes Then
                 aimProcess.Kill()
+                aimProcess.WaitForExit()
                 Check_AIM = False
             ElseIf NotEnded = MsgBoxResult.No Then
                 MsgBox("AIM will need to be closed before ads will be removed.")

@@ -35,10 +35,15 @@ Public Class ProgramTests
         Assert.That(Application.OpenForms.OfType(Of AboutBox), [Is].Empty)
     End Sub
 
-    <Test> Public Sub FindInstallationsListsEachVersion()
+    <Test> Public Sub FindInstallationsListsEachVersionAndReportsAMissingFolder()
         form = Shown()
         form.FindInstallationsButton.PerformClick()
         Assert.That(form.Installations.Items.Cast(Of Object).Select(Function(i) i.ToString), [Is].EquivalentTo({"Version: 6.1.4", "Version: 6.5.3"}))
+        IO.Directory.Delete(Install(), True)
+        Answer()
+        form.FindInstallationsButton.PerformClick()
+        Assert.That(Texts, [Is].EqualTo({"Error: C:\Program Files\AIM6\services\imApp\ could not be found. Please make sure AIM 6 is installed."}))
+        Assert.That(form.Installations.Items, [Is].Empty)
     End Sub
 
     <Test> Public Sub CheckingAnInstallationEnablesRemoveAdsAndUncheckingDisablesIt()

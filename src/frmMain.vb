@@ -19,7 +19,7 @@ Public Class frmMain
 
     'dirName is currently a hardcoded variable.
     'This is where we look for subdirectories
-    Private dirName As Object = "C:\Program Files\AIM6\services\imApp\"
+    Private dirName As String = "C:\Program Files\AIM6\services\imApp\"
 
     Private Sub Main_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If isBeta = True Then
@@ -44,14 +44,14 @@ Public Class frmMain
 
         Dim dirInfo As New System.IO.DirectoryInfo(dirName)
         Dim dirVersion As Version
-        Dim dirList As Object
+        Dim dirList As System.IO.DirectoryInfo()
         Try
             dirList = dirInfo.GetDirectories()
         Catch ex As System.IO.DirectoryNotFoundException
             MsgBox("Error: " & dirName & " could not be found. Please make sure AIM 6 is installed.")
             Exit Sub
         End Try
-        Dim dir As Object
+        Dim dir As System.IO.DirectoryInfo
 
         ' Every subdirectory of dirName is listed as a version, with no filtering.
         For Each dir In dirList
@@ -83,7 +83,7 @@ Public Class frmMain
             'these filenames need to resolve to something real, and then
             'something needs to be appended.
             Dim IsNotDead As Integer = 0
-            Dim DeadAdString As String = installation.directory.FullName.ToString
+            Dim DeadAdString As String = installation.directory.FullName
             Dim DeadAdFile As String = DeadAdString & "\content\bl\aolBuddyListAd.js"
             If System.IO.File.Exists(DeadAdFile) Then
 

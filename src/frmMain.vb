@@ -43,7 +43,6 @@ Public Class frmMain
         Installations.Items.Clear()
 
         Dim dirInfo As New System.IO.DirectoryInfo(dirName)
-        Dim dirVersion As Version
         Dim dirList As System.IO.DirectoryInfo()
         Try
             dirList = dirInfo.GetDirectories()
@@ -55,8 +54,7 @@ Public Class frmMain
 
         ' Every subdirectory of dirName is listed as a version, with no filtering.
         For Each dir In dirList
-            dirVersion = New Version(dir)
-            Installations.Items.Add(dirVersion)
+            Installations.Items.Add(New Version(dir))
         Next
         ' The result is not used here. This only offers to close a running AIM.
         Check_AIM()
@@ -168,8 +166,7 @@ Public Class frmMain
             writer.WriteLine("This file allows the ads removed by AIMAdRemover to be restored")
             writer.WriteLine("(although I'm not sure why you'd want to)")
             writer.WriteLine("")
-            Dim v As String = String.Format("Version {0}", My.Application.Info.Version.ToString)
-            writer.WriteLine(v)
+            writer.WriteLine(String.Format("Version {0}", My.Application.Info.Version.ToString))
             writer.Close()
 
             ' An installation counts as done only when both files were replaced.
@@ -179,8 +176,7 @@ Public Class frmMain
                 NotDeadInstalls = NotDeadInstalls + 1
             End If
         Next
-        Dim s As String = String.Format("Ad removal complete. {0} version(s) succeeded and {1} failed.", DeadInstalls, NotDeadInstalls)
-        MsgBox(s)
+        MsgBox(String.Format("Ad removal complete. {0} version(s) succeeded and {1} failed.", DeadInstalls, NotDeadInstalls))
         Installations.Items.Clear()
 
     End Sub
